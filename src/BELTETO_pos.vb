@@ -1008,6 +1008,7 @@ Public Class BELTETO_pos
                 If Com.IsOpen Then
                     Com.Close()
                 End If
+                fueradelinea.ShowDialog()
             End Try
 
             ' An empty input file makes ReadLine return Nothing, which compares equal to "" here,
@@ -1092,6 +1093,7 @@ Public Class BELTETO_pos
             ' also deletes AEntrada, and the next call deletes this response again at the top.
             EscribeRespuesta("99, No se encuentra archivo de entrada")
             LeerSolicitud = ""
+            Throw
         End Try
 
     End Function
@@ -1577,7 +1579,6 @@ seguir:
     Private Sub BELTETO_pos_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim Logo As New Splash
-        Dim respuesta As Boolean
         ultima_verificacion = Now
 
         Try
@@ -1624,6 +1625,15 @@ seguir:
             End
 
         End Try
+
+        iniciar(Logo)
+    End Sub
+
+    ''' <summary>
+    ''' Lo que Load hace una vez verificada la licencia.
+    ''' </summary>
+    Private Sub iniciar(ByVal Logo As Splash)
+        Dim respuesta As Boolean
 
         ' On False, the error panel is shown, a 99 response is written, Timer1 stays off and no
         ' request is processed.

@@ -87,6 +87,7 @@ Public Class FrmOffline
     Sub procesocompra()
         confirmar = True
         cancelar = False
+        Parametros("COMPRA", "40")
 
         escribir_salida(procesoppal(data, Com))
     End Sub

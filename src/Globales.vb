@@ -72,7 +72,7 @@ Module Globales
     Public id_terminal As String
     Public tiempo_fuera As Date
     Public tiempo_fuera_linea As Date
-    Public fueradelinea As New Offline
+    Public fueradelinea As New FrmOffline
     Public enlinea As Boolean = True
     Public mostrarCancel As Boolean = True
     Public AEntrada As String
@@ -173,8 +173,6 @@ Module Globales
                 Exit Function
             End If
 
-            'Muestra lo que va leyendo del puerto serial
-            Com.ReceivedBytesThreshold = 1
             If Not Com.IsOpen Then
                 Try
                     findcom(puerto, setcom, Com)
@@ -682,7 +680,7 @@ ControlError:
             If valor = "" Then
                 valor = "0"
             End If
-            Return FS & ncampo & Chr(0) & Chr(tamano) & Format(CSng(valor), relleno)
+            Return FS & ncampo & Chr(0) & Chr(tamano) & Format(CDbl(valor), relleno)
         Else
             relleno = ""
             For i = 1 To tamano - Len(valor)
@@ -984,6 +982,7 @@ control_error_:
             com.StopBits = StopBits.One
             com.Parity = Parity.None
             com.DataBits = 8
+            com.Encoding = System.Text.Encoding.GetEncoding(1252)
 
             valor = 0
 
