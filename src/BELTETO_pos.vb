@@ -1691,7 +1691,7 @@ seguir:
             Logo.Close()
             Logo.Dispose()
             ' One request is processed per start; proceso_unico is called only here.
-            proceso_unico()
+            BeginInvoke(New MethodInvoker(AddressOf proceso_unico))
 
         Else
             GrpError.Top = 84
