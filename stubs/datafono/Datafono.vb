@@ -13,7 +13,6 @@
 ' as received; 30, 34 and 35 from its arguments. To the till's cancel frame after a 99 it answers
 ' with "1" after the header.
 Imports System.Collections.Concurrent
-Imports System.Collections.Generic
 Imports System.Threading
 
 Module Datafono

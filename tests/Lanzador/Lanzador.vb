@@ -7,9 +7,9 @@
 '   clic:Forma.Control                     oprime el boton cuando esta visible y habilitado
 '   cerrar:Forma                           cierra la forma (un MessageBox) y espera que se vaya
 '   volcar                                 agrega lo que muestra la pantalla a pantalla.txt
-Imports System.Collections.Generic
-Imports System.Linq
+Imports System.IO
 Imports System.Reflection
+Imports System.Windows.Forms
 
 Module Lanzador
 
