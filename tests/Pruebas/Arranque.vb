@@ -12,7 +12,9 @@ Public Class Arranque
     <Fact>
     Public Sub SinLicenciaMuestraElAvisoYTerminaSinProcesar()
         Dim carpeta As String = Preparar(Venta, "")
-        Dim programa As Process = Process.Start(New ProcessStartInfo("mono", "App.exe") With {.WorkingDirectory = carpeta, .UseShellExecute = False})
+        Dim inicio As New ProcessStartInfo("mono", "App.exe") With {.WorkingDirectory = carpeta, .UseShellExecute = False}
+        inicio.EnvironmentVariables("MONO_IOMAP") = "all"
+        Dim programa As Process = Process.Start(inicio)
         Dim ventana As String = ""
         Dim limite As Date = Now.AddSeconds(30)
         Do While ventana = "" And Now < limite And Not programa.HasExited

@@ -48,7 +48,7 @@ Public Module Caja
     ' Una carpeta nueva con el programa, CONFIG.belteto con los ajustes dados ("[CLAVE]=valor;...")
     ' y, si la hay, la solicitud en IN.TXT.
     Public Function Preparar(ByVal entrada As String, ByVal ajustes As String) As String
-        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "caja-" & Guid.NewGuid().ToString("N"))
+        Dim carpeta As String = Path.Combine(Binarios, "cajas", Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(carpeta)
         For Each archivo As String In Directory.GetFiles(Binarios)
             If Path.GetFileName(archivo) Like "App.*" Or Path.GetFileName(archivo) Like "Lanzador.*" Or Path.GetFileName(archivo) Like "System.*.dll" Or archivo.EndsWith(".belteto") Then
