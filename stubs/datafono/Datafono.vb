@@ -5,7 +5,8 @@
 '
 '   Datafono.exe tipo saldo tarjeta cuenta franquicia [extra ...]
 '
-' It announces the operation keyed on it (tipo: 00, 01, ... ; 99 cancels), listing for 00 and 09
+' It announces the operation keyed on it (tipo: 00, 01, ... ; 99 cancels) and waits for its ACK as
+' long as the line is open, as the till reads it only once the cashier confirms; listing for 00 and 09
 ' the fields given as extra that the till may send; for 08 (Track II) the announcement carries the
 ' card and the track (the first extra) and is all. It then takes the till's request, writes its
 ' fields to datafono.txt (one NN=value line each), waits a second, as a host would, and answers:
@@ -50,7 +51,7 @@ Module Datafono
                 anuncio = anuncio & CAMPO(args(i), "")
             Next
         End If
-        If Not Enviar(anuncio) Or tipo = "08" Then Exit Sub
+        If Not Enviar(anuncio, Timeout.Infinite) Or tipo = "08" Then Exit Sub
 
         Dim pedido As Dictionary(Of String, String) = Recibir()
         If pedido Is Nothing Then Exit Sub
@@ -78,8 +79,9 @@ Module Datafono
         Return FS & ncampo & Chr(0) & ChrW(Len(valor)) & valor
     End Function
 
-    ' Sends a frame until it is answered ACK; False after three NACKs or ten seconds of silence.
-    Private Function Enviar(ByVal cuerpo As String) As Boolean
+    ' Sends a frame until it is answered ACK; False after three NACKs, or when espera ms pass in silence
+    ' or the line closes.
+    Private Function Enviar(ByVal cuerpo As String, Optional ByVal espera As Integer = 10000) As Boolean
         Dim largo As String = Format(Len(cuerpo), "0000")
         Dim trama As New List(Of Byte) From {STX, CByte(Val(Mid(largo, 1, 1)) * 16 + Val(Mid(largo, 2, 1))), CByte(Val(Mid(largo, 3, 1)) * 16 + Val(Mid(largo, 4, 1)))}
         trama.AddRange(latin.GetBytes(cuerpo))
@@ -91,7 +93,7 @@ Module Datafono
             salida.Flush()
             Dim b As Integer
             Do
-                b = Leer(10000)
+                b = Leer(espera)
                 If b = ACK Then Return True
             Loop Until b = NACK Or b < 0
             If b < 0 Then Return False

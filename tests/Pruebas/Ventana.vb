@@ -6,7 +6,7 @@ Public Class Ventana
     <InlineData("90000", "APROBADA", "00")>
     <InlineData("100", "RECHAZADA", "51")>
     Public Sub Modo3MuestraLaSolicitudYEsperaElOk(ByVal saldo As String, ByVal estado As String, ByVal codigo As String)
-        Dim corrida As Corrida = Correr("6,20000,1234,CAJA01", "06 " & saldo & " " & Tarjeta, "espera:BELTETO_pos.lblactual.Text=[1-9]/30|volcar|clic:BELTETO_pos.btnOk|espera:BELTETO_pos.GrpRespuesta.Top=84|volcar|clic:BELTETO_pos.btnCerrar", "[VISIBLE]=3")
+        Dim corrida As Corrida = Correr("6,20000,1234,CAJA01", "06 " & saldo & " " & Tarjeta, "espera:BELTETO_pos.lblactual.Text=1[2-9]/30|volcar|clic:BELTETO_pos.btnOk|espera:BELTETO_pos.GrpRespuesta.Top=84|volcar|clic:BELTETO_pos.btnCerrar", "[VISIBLE]=3")
         Dim espera As Dictionary(Of String, String) = corrida.Pantallas()(0), respuesta As Dictionary(Of String, String) = corrida.Pantallas()(1)
         Assert.Equal({"Monto|20000", "Clave|********", "Cod. Cajero|CAJA01"}, {espera("BELTETO_pos.lstEntrada(0)"), espera("BELTETO_pos.lstEntrada(1)"), espera("BELTETO_pos.lstEntrada(2)")})
         Assert.Equal("1", espera("BELTETO_pos.Opacity"))
