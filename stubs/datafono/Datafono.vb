@@ -5,11 +5,12 @@
 '
 '   Datafono.exe tipo saldo tarjeta cuenta franquicia [extra ...]
 '
-' It announces the operation keyed on it (tipo: 00, 01, ... ; 99 cancels) and waits for its ACK as
-' long as the line is open, as the till reads it only once the cashier confirms; listing for 00 and 09
+' It announces the operation keyed on it (tipo: 00, 01, ... ; 99 cancels), listing for 00 and 09
 ' the fields given as extra that the till may send; for 08 (Track II) the announcement carries the
-' card and the track (the first extra) and is all. It then takes the till's request, writes its
-' fields to datafono.txt (one NN=value line each), waits a second, as a host would, and answers:
+' card and the track (the first extra) and is all. It waits for the ACK of that announcement as long
+' as the line is open: the till reads it only once the cashier confirms. It then takes the till's
+' request, writes its fields to datafono.txt (one NN=value line each), waits a second, as a host
+' would, and answers:
 ' 00 "00", or "51" when field 40 exceeds saldo; 01 and 77 from the counter in datafono.num; 40 and 41
 ' as received; 30, 34 and 35 from its arguments. To the till's cancel frame after a 99 it answers
 ' with "1" after the header.
