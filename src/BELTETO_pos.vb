@@ -649,10 +649,10 @@ Public Class BELTETO_pos
                 Else
                     lstEntrada.Items(8).SubItems(0).Text = NOM_CAMPO("33")
                     If Parametros("CHEQUE", "33") = True Then
-                        lstEntrada.Items(8).SubItems(1).Text = entrada(9)
+                        lstEntrada.Items(8).SubItems(1).Text = entrada(10)
                     Else
                         lstEntrada.Items(8).SubItems(1).Text = ""
-                        entrada(9) = ""
+                        entrada(10) = ""
                     End If
                     tt = 8
                 End If
@@ -941,8 +941,8 @@ Public Class BELTETO_pos
                 If Parametros("TRACK", "33") = True Then
                     lstEntrada.Items(0).SubItems(1).Text = entrada(1)
                 Else
-                    lstEntrada.Items(0).SubItems(1).Text = "0"
-                    entrada(1) = 0
+                    lstEntrada.Items(0).SubItems(1).Text = ""
+                    entrada(1) = ""
                 End If
 
             ' Unknown codes set tt to -1, which makes the group box 44 pixels high and the
@@ -1211,17 +1211,17 @@ Public Class BELTETO_pos
                             For w2 = 1 To CInt(Maxtime)
                                 Randomize()
                                 w1 = Int(w2 * Rnd() + 1)
-                                If timeout > MaxTimeOut Or confirmar = True Then
+                                If timeout > MaxTimeOut Or confirmar = True Or cancelar Then
                                     GoTo seguir
                                 End If
                                 Application.DoEvents()
                             Next
 seguir:
-                        Loop Until confirmar = True Or timeout > MaxTimeOut
+                        Loop Until confirmar = True Or timeout > MaxTimeOut Or cancelar
 
-                        ' A request is sent only when it is confirmed before MaxTimeOut. A timeout
-                        ' equal to MaxTimeOut counts as expired.
-                        If timeout < MaxTimeOut Then
+                        ' A request is sent only when it is confirmed, and not cancelled, before
+                        ' MaxTimeOut. A timeout equal to MaxTimeOut counts as expired.
+                        If timeout < MaxTimeOut And Not cancelar Then
 
                             ' Com is passed to procesoppal, and its return string is what goes to
                             ' ASalida.
@@ -1394,9 +1394,8 @@ seguir:
         cancelar = False
     End Sub
     Private Sub btncancelar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btncancelar.Click
-        ' Pushing timeout past MaxTimeOut is what makes the wait loop exit into the cancel branch.
-        ' The check right after DoEvents sees it before Timer1_Tick recomputes timeout from
-        ' elapsed time.
+        ' Pushing timeout past MaxTimeOut and setting cancelar make the wait loop exit into the
+        ' cancel branch, even when Timer1_Tick recomputes timeout from elapsed time first.
         timeout = MaxTimeOut + 1
         lblactual.Text = timeout
         Pbar1.Value = 0
@@ -1463,8 +1462,8 @@ seguir:
         Try
 
             ' All conversions run before the file is written. A non-numeric entry, or a mode above
-            ' 255 for CByte, throws; the Catch below swallows it and CONFIG.belteto is not
-            ' written. Values assigned before the failing line stay changed in memory.
+            ' 255 for CByte, throws; the Catch below logs it to error.txt and CONFIG.belteto is
+            ' not written. Values assigned before the failing line stay changed in memory.
             hWndNoForm = CByte(txtVisible.Text)
             HCodCaj = IIf(chkcodigocajero.Checked = True, 1, 0)
             MaxTimeOut = CDbl(lblmaxtimeout.Text)
@@ -1538,6 +1537,7 @@ seguir:
             objStream.Close()
 
         Catch ex As Exception
+            control_error(ex.Message, "Guardar configuracion")
 
         End Try
 

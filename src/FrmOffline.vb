@@ -18,21 +18,21 @@ Public Class FrmOffline
             Exit Sub
         End If
 
-        If Not IsNumeric(txtvalor.Text) Then
+        If Not IsNumeric(txtvalor.Text) Or txtvalor.Text Like "*[!0-9]*" Then
             hayerrores = True
             txtvalor.Focus()
             MessageBox.Show("Por favor ingrese un monto válido, sin signos, sin decimales y sin formato.", "Datos Incorrectos", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
 
-        If Not IsNumeric(txtIva.Text) Then
+        If Not IsNumeric(txtIva.Text) Or txtIva.Text Like "*[!0-9]*" Then
             hayerrores = True
             txtIva.Focus()
             MessageBox.Show("Por favor ingrese un valor de IVA válido, sin signos, sin decimales y sin formato.", "Datos Incorrectos", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
 
-        If Not IsNumeric(txtBaseDevolucion.Text) Then
+        If Not IsNumeric(txtBaseDevolucion.Text) Or txtBaseDevolucion.Text Like "*[!0-9]*" Then
             hayerrores = True
             txtBaseDevolucion.Focus()
             MessageBox.Show("Por favor ingrese un valor Base de Devolución válido, sin signos, sin decimales y sin formato.", "Datos Incorrectos", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -80,6 +80,7 @@ Public Class FrmOffline
                 procesocompra()
             Catch ex As Exception
                 control_error(ex.Message, "Procesando soicitud fuera de linea")
+                btnprocesar.Enabled = True
             End Try
         End If
     End Sub

@@ -12,9 +12,9 @@ Module Globales
     Private Const header As String = "60000000001"
 
     Public Declare Function SetWindowPos Lib "user32" _
-    (ByVal hwnd As Long, ByVal hWndInsertAfter As Long, ByVal x As Long _
-    , ByVal y As Long, ByVal cx As Long, ByVal cy As Long, _
-    ByVal wFlags As Long) As Long
+    (ByVal hwnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal x As Integer _
+    , ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, _
+    ByVal wFlags As Integer) As Integer
     '    the following constants determine the
     '    placement of the window
     Public Const SWP_NOMOVE As Long = 2
@@ -584,6 +584,7 @@ Module Globales
                     End If
                 Next
                 intentos += 1
+                mensaje = ""
             Else
 
                 For j = 1 To Maxtime
@@ -978,10 +979,10 @@ control_error_:
         Do
             ok = True
 
-            com.BaudRate = "9600"
-            com.StopBits = StopBits.One
-            com.Parity = Parity.None
-            com.DataBits = 8
+            com.BaudRate = Split(setcom, ",")(0)
+            com.StopBits = Split(setcom, ",")(3)
+            com.Parity = InStr("NOEMS", UCase(Split(setcom, ",")(1))) - 1
+            com.DataBits = Split(setcom, ",")(2)
             com.Encoding = System.Text.Encoding.GetEncoding(1252)
 
             valor = 0
@@ -1116,10 +1117,11 @@ ControlError:
             If InStr(UCase(dato), "[CODIGOCAJERO]") > 0 Then HCodCaj = Trim(Mid(dato, InStr(dato, "=") + 1, Len(dato)))
             If InStr(UCase(dato), "[ENTRADA]") > 0 Then AEntrada = Trim(Mid(dato, InStr(dato, "=") + 1, Len(dato)))
             If InStr(UCase(dato), "[SALIDA]") > 0 Then ASalida = Trim(Mid(dato, InStr(dato, "=") + 1, Len(dato)))
-            If InStr(UCase(dato), "[CONFIRMAR]") > 0 Then Confirmacion = Trim(Mid(dato, InStr(dato, "=") + 1, Len(dato))) Else Confirmacion = "SI"
+            If InStr(UCase(dato), "[CONFIRMAR]") > 0 Then Confirmacion = Trim(Mid(dato, InStr(dato, "=") + 1, Len(dato)))
         Loop
         streamFile.Close()
 
+        If Confirmacion = "" Then Confirmacion = "SI"
         If AEntrada = "" Then AEntrada = "IN.TXT"
         If ASalida = "" Then ASalida = "OUT.TXT"
         id_terminal = myIPAddres()

@@ -3,7 +3,7 @@
 ' COM<n>, with the line on its standard input and output. Frame: STX, body length as BCD, body, ETX,
 ' LRC (XOR from the length to ETX); each good frame is answered ACK, a bad one NACK.
 '
-'   Datafono.exe tipo saldo tarjeta cuenta franquicia [extra ...]
+'   Datafono.exe tipo saldo tarjeta cuenta franquicia [extra ...] [ruido]
 '
 ' It announces the operation keyed on it (tipo: 00, 01, ... ; 99 cancels), listing for 00 and 09
 ' the fields given as extra that the till may send; for 08 (Track II) the announcement carries the
@@ -13,7 +13,8 @@
 ' would, and answers:
 ' 00 "00", or "51" when field 40 exceeds saldo; 01 and 77 from the counter in datafono.num; 40 and 41
 ' as received; 30, 34 and 35 from its arguments. To the till's cancel frame after a 99 it answers
-' with "1" after the header.
+' with "1" after the header. With ruido, the first copy of its answer comes with one bit flipped in
+' the answer code, as line noise would leave it, and the copy it sends on the till's NACK is clean.
 Imports System.Collections.Concurrent
 Imports System.Threading
 
@@ -31,6 +32,8 @@ Module Datafono
     Private ReadOnly salida As IO.Stream = Console.OpenStandardOutput()
 
     Sub Main(ByVal args() As String)
+        Dim ruido As Boolean = args.Contains("ruido")
+        args = args.Where(Function(a) a <> "ruido").ToArray()
         Dim tipo As String = args(0)
         Dim anuncio As String = header & "0" & tipo & "000"
 
@@ -73,7 +76,7 @@ Module Datafono
         Enviar(header & "0" & tipo & "000" & CAMPO("00", respuesta) & CAMPO("01", Format(numero, "000000")) _
                & CAMPO("30", args(2)) & CAMPO("34", args(3)) & CAMPO("35", args(4)) _
                & CAMPO("40", monto) & CAMPO("41", If(pedido.ContainsKey("41"), pedido("41"), "0")) _
-               & CAMPO("77", Format(numero, "000000")))
+               & CAMPO("77", Format(numero, "000000")), ruido:=ruido)
     End Sub
 
     Private Function CAMPO(ByVal ncampo As String, ByVal valor As String) As String
@@ -81,8 +84,8 @@ Module Datafono
     End Function
 
     ' Sends a frame until it is answered ACK; False after three NACKs, or when espera ms pass in silence
-    ' or the line closes.
-    Private Function Enviar(ByVal cuerpo As String, Optional ByVal espera As Integer = 10000) As Boolean
+    ' or the line closes. With ruido the first copy has a bit of the answer code flipped.
+    Private Function Enviar(ByVal cuerpo As String, Optional ByVal espera As Integer = 10000, Optional ByVal ruido As Boolean = False) As Boolean
         Dim largo As String = Format(Len(cuerpo), "0000")
         Dim trama As New List(Of Byte) From {STX, CByte(Val(Mid(largo, 1, 1)) * 16 + Val(Mid(largo, 2, 1))), CByte(Val(Mid(largo, 3, 1)) * 16 + Val(Mid(largo, 4, 1)))}
         trama.AddRange(latin.GetBytes(cuerpo))
@@ -90,7 +93,9 @@ Module Datafono
         trama.Add(trama.Skip(1).Aggregate(Function(a, b) a Xor b))
 
         For intento As Integer = 1 To 3
-            salida.Write(trama.ToArray(), 0, trama.Count)
+            Dim copia As Byte() = trama.ToArray()
+            If ruido And intento = 1 Then copia(25) = copia(25) Xor CByte(1)
+            salida.Write(copia, 0, copia.Length)
             salida.Flush()
             Dim b As Integer
             Do

@@ -30,13 +30,17 @@ Public Class FueraDeLinea
         Dim corrida As Corrida = Correr(Nothing, "00 50000 " & Tarjeta & " 40",
             Digitar("abc", "x", "x", "x") & revisar & Digitar("123", "x", "x", "x") & revisar & Digitar("123", "20000", "x", "x") & revisar &
             Digitar("123", "20000", "3200", "x") & revisar & Digitar("123", "20000", "20001", "0") & revisar & Digitar("123", "20000", "0", "20001") & revisar &
+            Digitar("123", "-20000", "3200", "16800") & revisar & Digitar("123", "20000", "3200.5", "16800") & revisar & Digitar("123", "20000", "3200", "16,800") & revisar &
             "cerrar:FrmOffline")
         Assert.Equal({"txttarjeta: Por favor ingrese una referencia de pago",
                       "txtvalor: Por favor ingrese un monto válido, sin signos, sin decimales y sin formato.",
                       "txtIva: Por favor ingrese un valor de IVA válido, sin signos, sin decimales y sin formato.",
                       "txtBaseDevolucion: Por favor ingrese un valor Base de Devolución válido, sin signos, sin decimales y sin formato.",
                       "txtIva: El valor del IVA no puede ser mayor al valor de la venta.",
-                      "txtBaseDevolucion: El valor de la Base de Devolución no puede ser mayor al valor de la venta."},
+                      "txtBaseDevolucion: El valor de la Base de Devolución no puede ser mayor al valor de la venta.",
+                      "txtvalor: Por favor ingrese un monto válido, sin signos, sin decimales y sin formato.",
+                      "txtIva: Por favor ingrese un valor de IVA válido, sin signos, sin decimales y sin formato.",
+                      "txtBaseDevolucion: Por favor ingrese un valor Base de Devolución válido, sin signos, sin decimales y sin formato."},
                      corrida.Pantallas().Select(Function(p) p("FrmOffline.Activo") & ": " & p("MessageBoxForm.msgbox_text")))
         Assert.Empty(corrida.Recibido())
     End Sub

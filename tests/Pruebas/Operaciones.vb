@@ -3,9 +3,12 @@ Public Class Operaciones
 
     Private Const Aprobada As String = "00,000001,411111111111,CR,VISA      ,"
 
-    <Fact>
-    Public Sub VentaAprobada()
-        Dim corrida As Corrida = Correr(Venta, "00 50000 " & Tarjeta & " 40 41 42 44 66")
+    ' Con ruido, la primera copia de la respuesta llega con la suma de control errada.
+    <Theory>
+    <InlineData("")>
+    <InlineData(" ruido")>
+    Public Sub VentaAprobada(ByVal ruido As String)
+        Dim corrida As Corrida = Correr(Venta, "00 50000 " & Tarjeta & " 40 41 42 44 66" & ruido)
         Assert.Equal({"40=000000010000", "41=000000001600", "42=000000008400", "44=000000000000", "66=FAC123    "}, corrida.Recibido())
         Assert.Equal(Aprobada & "000000010000,000000001600,      ,  ,000001", corrida.Salida())
     End Sub

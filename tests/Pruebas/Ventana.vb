@@ -20,9 +20,10 @@ Public Class Ventana
         Assert.Contains(" - O-6 ", registro)
     End Sub
 
+    ' Una linea en blanco tras [CONFIRMAR] no lo vuelve a SI.
     <Fact>
     Public Sub SinConfirmarEnvioSinOk()
-        Dim corrida As Corrida = Correr(Venta, "00 50000 " & Tarjeta & " 40", "espera:BELTETO_pos.GrpRespuesta.Top=84|clic:BELTETO_pos.btnCerrar", "[VISIBLE]=3;[CONFIRMAR]=NO")
+        Dim corrida As Corrida = Correr(Venta, "00 50000 " & Tarjeta & " 40", "espera:BELTETO_pos.GrpRespuesta.Top=84|clic:BELTETO_pos.btnCerrar", "[VISIBLE]=3;[CONFIRMAR]=NO" & vbLf)
         Assert.Equal({"40=000000010000"}, corrida.Recibido())
         Assert.StartsWith("00,000001,", corrida.Salida())
     End Sub
