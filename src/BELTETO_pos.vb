@@ -1100,7 +1100,7 @@ Public Class BELTETO_pos
     ''' <summary>
     ''' Reads one request, shows it, waits for confirmation within MaxTimeOut, and sends it through
     ''' procesoppal, writing the reply to ASalida. Afterwards it either ends the process or shows
-    ''' the result panel, depending on hWndNoForm.
+    ''' the result panel, depending on modoVisible.
     ''' </summary>
     Private Sub proceso_unico()
 
@@ -1160,7 +1160,7 @@ Public Class BELTETO_pos
 
                 ' Modes follow cmbVisible: 1 Invisible, 2 Impresión, 3 Visible, 4 Admin. Only
                 ' modes above 1 show the fields and wait for confirmation.
-                If hWndNoForm > 1 Then
+                If modoVisible > 1 Then
                     Me.Visible = True
                     Application.DoEvents()
                     btnOk.Visible = True
@@ -1168,7 +1168,7 @@ Public Class BELTETO_pos
                     lblmaxtime.Text = Maxtime
                     lblmaxtimeout.Text = MaxTimeOut
                     lblconfiguracion.Text = setcom
-                    txtVisible.Text = hWndNoForm
+                    txtVisible.Text = modoVisible
                     txtidterminal.Text = id_terminal
                     chkcodigocajero.Checked = IIf(HCodCaj = 1, True, False)
 
@@ -1179,17 +1179,17 @@ Public Class BELTETO_pos
 
                     ' Mode 2 stays fully transparent yet still goes through the confirmation wait.
                     ' Load sets confirmar to True in that mode, so the wait ends at once.
-                    If hWndNoForm < 3 Then
+                    If modoVisible < 3 Then
                         Me.Opacity = 0
                     Else
                         Me.Opacity = 100
                         x = SetTopMostWindow(CType(Me.Handle, Long), True)
                     End If
-                    If hWndNoForm = 4 Then
+                    If modoVisible = 4 Then
                         Me.Width = 834
                         btnadmin.Text = "<"
                     End If
-                    If hWndNoForm = 3 Then
+                    If modoVisible = 3 Then
                         Me.Width = 214
                         btnadmin.Text = ">"
                     End If
@@ -1339,7 +1339,7 @@ seguir:
 
         ' Modes 1 and 2 end the process after one request. Modes 3 and 4 stay open to show the
         ' result until a Cerrar button is pressed.
-        If hWndNoForm < 3 Then
+        If modoVisible < 3 Then
             End
         Else
             ' An empty request, or one starting with "99", shows the file error text. A response
@@ -1464,7 +1464,7 @@ seguir:
             ' All conversions run before the file is written. A non-numeric entry, or a mode above
             ' 255 for CByte, throws; the Catch below logs it to error.txt and CONFIG.belteto is
             ' not written. Values assigned before the failing line stay changed in memory.
-            hWndNoForm = CByte(txtVisible.Text)
+            modoVisible = CByte(txtVisible.Text)
             HCodCaj = IIf(chkcodigocajero.Checked = True, 1, 0)
             MaxTimeOut = CDbl(lblmaxtimeout.Text)
             Pbar1.Maximum = MaxTimeOut
@@ -1488,20 +1488,20 @@ seguir:
 
 
             ' Same mode layouts as Load; modes 1 and 2 hide the window and preset confirmar.
-            Select Case hWndNoForm
+            Select Case modoVisible
 
-                Case 1     'hWndNoForm = invisible
+                Case 1     'modoVisible = invisible
                     Me.Opacity = 0
 
                     confirmar = True
 
-                Case 2     'hWndNoForm = Impresion
+                Case 2     'modoVisible = Impresion
                     Me.Opacity = 0
 
                     confirmar = True
 
                 Case 3
-                    'hWndNoForm = Visible pero sin configuracion
+                    'modoVisible = Visible pero sin configuracion
                     Me.Opacity = 100
                     Me.Width = 214
                     Me.Height = GrpEntrada.Height + GrpConfirma.Height + picLogo.Height + 20
@@ -1529,7 +1529,7 @@ seguir:
             objStream.WriteLine("[CONFIGURACION]=" & setcom)
             objStream.WriteLine("[SLEEP]=" & Maxtime)
             objStream.WriteLine("[TIMEOUT]=" & MaxTimeOut)
-            objStream.WriteLine("[VISIBLE]=" & hWndNoForm)
+            objStream.WriteLine("[VISIBLE]=" & modoVisible)
             objStream.WriteLine("[CODIGOCAJERO]=" & HCodCaj)
             objStream.WriteLine("[ENTRADA]=" & AEntrada)
             objStream.WriteLine("[SALIDA]=" & ASalida)
@@ -1645,11 +1645,11 @@ seguir:
             lblmaxtime.Text = Maxtime
             lblmaxtimeout.Text = MaxTimeOut
             lblconfiguracion.Text = setcom
-            txtVisible.Text = hWndNoForm
-            ' A hWndNoForm above 4 makes SelectedIndex throw, since the combo has four items.
+            txtVisible.Text = modoVisible
+            ' A modoVisible above 4 makes SelectedIndex throw, since the combo has four items.
             ' Setting the index raises cmbVisible_SelectedIndexChanged, which writes the same mode
             ' back into txtVisible.
-            cmbVisible.SelectedIndex = (hWndNoForm - 1)
+            cmbVisible.SelectedIndex = (modoVisible - 1)
             txtidterminal.Text = id_terminal
             chkcodigocajero.Checked = IIf(HCodCaj = 1, True, False)
             Pbar1.Maximum = MaxTimeOut
@@ -1657,7 +1657,7 @@ seguir:
 
             ' Modes 1 and 2 hide the window and preset confirmar, so no confirmation is waited
             ' for.
-            Select Case hWndNoForm
+            Select Case modoVisible
 
 
                 Case 1  ' invisible

@@ -60,7 +60,7 @@ Module Globales
     Public HCodCaj As Byte
     Public puerto As String
     Public setcom As String
-    Public hWndNoForm As Byte
+    Public modoVisible As Byte
     Public fileInput As String
     Public fileOutput As String
     Public realpuerto As String
@@ -1113,7 +1113,7 @@ ControlError:
             If InStr(UCase(dato), "[CONFIGURACION]") > 0 Then setcom = Trim(Mid(dato, InStr(dato, "=") + 1, Len(dato)))
             If InStr(UCase(dato), "[SLEEP]") > 0 Then Maxtime = Trim(Mid(dato, InStr(dato, "=") + 1, Len(dato)))
             If InStr(UCase(dato), "[TIMEOUT]") > 0 Then MaxTimeOut = Trim(Mid(dato, InStr(dato, "=") + 1, Len(dato)))
-            If InStr(UCase(dato), "[VISIBLE]") > 0 Then hWndNoForm = Trim(Mid(dato, InStr(dato, "=") + 1, Len(dato)))
+            If InStr(UCase(dato), "[VISIBLE]") > 0 Then modoVisible = Trim(Mid(dato, InStr(dato, "=") + 1, Len(dato)))
             If InStr(UCase(dato), "[CODIGOCAJERO]") > 0 Then HCodCaj = Trim(Mid(dato, InStr(dato, "=") + 1, Len(dato)))
             If InStr(UCase(dato), "[ENTRADA]") > 0 Then AEntrada = Trim(Mid(dato, InStr(dato, "=") + 1, Len(dato)))
             If InStr(UCase(dato), "[SALIDA]") > 0 Then ASalida = Trim(Mid(dato, InStr(dato, "=") + 1, Len(dato)))
@@ -1629,7 +1629,7 @@ Errorx:
                 respuesta = respuesta & Hex(Asc(Mid(trama, i, 1))) & " "
             Next
 
-            If hWndNoForm > 2 Then
+            If modoVisible > 2 Then
                 archivo = File.AppendText(Application.StartupPath & "\logserial.dat")
                 archivo.WriteLine(Format(Now, "dd/MM/yyyy hh:mm:ss") & " - " & tipo & "-" & respuesta)
                 archivo.Close()
