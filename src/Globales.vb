@@ -50,7 +50,7 @@ Module Globales
     Public timeout As Double
     Public Maxtime As Double
     Public MaxTimeOut As Double
-    Public maxTray_ As Byte
+    Public reintentos As Byte
     Private Const STX As Integer = &H2
     Private Const ETX As Char = ChrW(&H3)
     Private Const ACK As Integer = &H6
@@ -281,7 +281,7 @@ Module Globales
             End If
 
 
-            maxTray_ = 0
+            reintentos = 0
             If t <> "08" Then
                 ok = False
                 Do
@@ -404,11 +404,11 @@ Module Globales
                         interfase = "99, Falla de comunicacion con el datafono, No responde !!"
                         Exit Function
                     End If
-                    If byteenviado = 2 Then maxTray_ += 1
-                Loop While Not ok And maxTray_ < 3
+                    If byteenviado = 2 Then reintentos += 1
+                Loop While Not ok And reintentos < 3
 
 
-                If maxTray_ >= 3 Then
+                If reintentos >= 3 Then
                     Com.Close()
                     interfase = "99, Falla de comunicacion con el datafono, No responde !!"
                     Exit Function
@@ -920,7 +920,7 @@ control_error_:
     Public Function Send_(ByVal sChar_ As String, ByRef com As SerialPort) As Byte
         Dim respSer As String = ""
         Dim ok As Boolean = False
-        Dim sendBytes As Byte = 0
+        Dim intentos As Byte = 0
         Dim tiempo_envio As Date
 
         Dim i As Integer
@@ -946,15 +946,15 @@ control_error_:
             Loop While Not (Len(respSer) > 0 And com.BytesToRead = 0 Or DateDiff("s", tiempo_envio, Now) > 2)
 
             If DateDiff("s", tiempo_envio, Now) > 2 Then
-                sendBytes = sendBytes + 1
+                intentos = intentos + 1
                 tiempo_envio = Now
             End If
 
-        Loop Until InStr(1, respSer, Chr(ACK), vbBinaryCompare) Or sendBytes >= 3 Or InStr(1, respSer, Chr(NACK), vbBinaryCompare)
+        Loop Until InStr(1, respSer, Chr(ACK), vbBinaryCompare) Or intentos >= 3 Or InStr(1, respSer, Chr(NACK), vbBinaryCompare)
 
         log_serial("I", respSer)
 
-        If sendBytes >= 3 Then
+        If intentos >= 3 Then
             log_serial("C Intentos Mayor a 3", "0")
             Return 1
         End If
