@@ -47,7 +47,6 @@ Public Class BELTETO_pos
         Dim salida() As String
         Dim nivel1 As Short
         Dim v1 As Integer
-        Dim ix As String
         Dim z As Integer
 
 
@@ -470,8 +469,7 @@ Public Class BELTETO_pos
             lstEntrada.Items.Add(lstrta(v1).campo)
             lstEntrada.Items(v1).SubItems.Add(lstrta(v1).valor)
         Next
-        ix = entrada(0)
-        Select Case ix
+        Select Case entrada(0)
             Case "0" 'Compra
 
                 lstEntrada.Items(0).SubItems(0).Text = NOM_CAMPO("40")
@@ -985,9 +983,8 @@ Public Class BELTETO_pos
     ''' </summary>
     Public Function obtener_entrada() As String
 
-        Dim tipooper, codigoT, retornoT As String
+        Dim tipooper As String
         tipooper = ""
-        retornoT = ""
         Try
             Try
 
@@ -1026,8 +1023,7 @@ Public Class BELTETO_pos
 
                 ' Single-digit codes include their comma and two-digit codes do not: "0,..." gives
                 ' "0," and "10,..." gives "10". Codes with no Case leave lblTipoOper unchanged.
-                codigoT = Mid(tipooper, 1, 2)
-                Select Case codigoT
+                Select Case Mid(tipooper, 1, 2)
                     Case "0,"
                         lblTipoOper.Text = "Compra"
                     Case "1,"
@@ -1183,7 +1179,7 @@ Public Class BELTETO_pos
                         Me.Opacity = 0
                     Else
                         Me.Opacity = 100
-                        x = SetTopMostWindow(CType(Me.Handle, Long), True)
+                        x = SetTopMostWindow(Me.Handle, True)
                     End If
                     If modoVisible = 4 Then
                         Me.Width = 834
@@ -1208,7 +1204,7 @@ Public Class BELTETO_pos
                         ' between. The exit test runs on every inner pass, so Maxtime only sets
                         ' how many passes make up one outer round.
                         Do
-                            For w2 = 1 To CInt(Maxtime)
+                            For w2 = 1 To Maxtime
                                 Randomize()
                                 w1 = Int(w2 * Rnd() + 1)
                                 If timeout > MaxTimeOut Or confirmar = True Or cancelar Then
@@ -1718,8 +1714,6 @@ seguir:
     ''' Runs every second while Timer1 is enabled and acts only while a request is pending.
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        Dim vv1 As Boolean
-
         If En_Proceso Then
             'vverifica si ha sobrepasado el tiempo de espera
             If DateDiff("s", tiempo_fuera, Now) > MaxTimeOut Then
@@ -1734,8 +1728,7 @@ seguir:
             ' Reaching MaxTimeOut writes a 99 response and ends the process. A plain timeout
             ' therefore never returns to the wait loop in proceso_unico; only btncancelar leads to
             ' its cancel branch.
-            vv1 = timeout >= MaxTimeOut
-            If vv1 Then
+            If timeout >= MaxTimeOut Then
                 Pbar1.Value = 0
                 EscribeRespuesta("99,Se supera el tiempo de espera, operacion cancelada")
                 En_Proceso = False

@@ -1073,7 +1073,6 @@ ControlError:
 
         Dim archivo As System.IO.StreamWriter
         archivo = File.AppendText(Application.StartupPath & "\error.txt")
-        fuente = fuente
 
 
         archivo.Write( _
